@@ -16,6 +16,8 @@ Public Class Login
     Protected WithEvents form1 As Global.System.Web.UI.HtmlControls.HtmlForm
 
     Protected Sub btnLogin_Load(sender As Object, e As EventArgs) Handles btnLogin.Load
+        ' A full postback, so that divMessage, outside Updatepanel1, shows the message
+        ScriptManager1.RegisterPostBackControl(btnLogin)
         If Not IsPostBack Then
             If Request("Logout") = 1 Then
                 Session.Abandon()

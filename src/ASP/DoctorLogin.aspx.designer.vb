@@ -7,6 +7,7 @@ Imports System.Web.UI.HtmlControls
 Namespace ASP
 Public Class doctorlogin_aspx
     Inherits Global.Login
+    Implements System.Web.SessionState.IRequiresSessionState
 
     Private Shared __initialized As Boolean
 

@@ -1,0 +1,5 @@
+Namespace Cylaza.Mediware.CAS.Domain
+    Public Class HospitalDto
+        Public Property HospitalCode As String = ""
+    End Class
+End Namespace
