@@ -4,10 +4,11 @@ Namespace Cylaza.Mediware.CAS.Core
     Public Class GenFunction
         ' Appends a dated line to Log/yyyyMMdd.log in the site root.
         Public Sub AddToLogFile(ByVal sMessage As String, ByVal ex As Exception, ByVal sUserCode As String, ByVal sPageName As String)
+            Dim dtNow As DateTime = Now
             Dim sLogFolder As String = Path.Combine(HttpRuntime.AppDomainAppPath, "Log")
             Directory.CreateDirectory(sLogFolder)
-            File.AppendAllText(Path.Combine(sLogFolder, Now.ToString("yyyyMMdd") & ".log"),
-                               String.Join(" ", Now.ToString("yyyy-MM-dd HH:mm:ss"), sMessage, sUserCode, sPageName, ex.ToString()) & Environment.NewLine)
+            File.AppendAllText(Path.Combine(sLogFolder, dtNow.ToString("yyyyMMdd") & ".log"),
+                               String.Join(" ", dtNow.ToString("yyyy-MM-dd HH:mm:ss"), sMessage, sUserCode, sPageName, ex.ToString()) & Environment.NewLine)
         End Sub
 
         ' sData: Base64 of the IV (16 bytes) and the AES-256-CBC ciphertext; the key is the SHA-256 of sKey.
