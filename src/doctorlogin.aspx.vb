@@ -23,11 +23,11 @@ Public Class Login
                 Session.Abandon()
             Else
                 Dim objGenFunctions As New GenFunction
-                If Not Request("txtUData") = "" Then
+                If Not Request.Form("txtUData") = "" Then
                     Dim un, pw, sKey As String
-                    un = Request("txtUData")
-                    pw = Request("txtPData")
-                    sKey = Request("txtKData")
+                    un = Request.Form("txtUData")
+                    pw = Request.Form("txtPData")
+                    sKey = ConfigurationManager.AppSettings("SignOnKey")
                     un = objGenFunctions.GetDecriptData(un, sKey)
                     txtUsername.Value = un
                     pw = objGenFunctions.GetDecriptData(pw, sKey)

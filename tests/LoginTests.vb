@@ -38,8 +38,14 @@ Public Class LoginTests
         End Using
     End Function
 
+    ' The other application posts the data, encrypted with the key SignOnKey of src/web.config, which doesn't travel.
+    Private Shared Function HandOverData(sUserName As String) As FormUrlEncodedContent
+        Const sKey As String = "change-this-shared-key"
+        Return New FormUrlEncodedContent(New Dictionary(Of String, String) From {{"txtUData", Encrypt(sUserName, sKey)}, {"txtPData", Encrypt("pw", sKey)}})
+    End Function
+
     Private Function HandOver(sUserName As String) As HttpResponseMessage
-        Return GetPage("?txtUData=" & Uri.EscapeDataString(Encrypt(sUserName, "k3y")) & "&txtPData=" & Uri.EscapeDataString(Encrypt("pw", "k3y")) & "&txtKData=k3y")
+        Return Client.PostAsync(Site & "DoctorLogin.aspx", HandOverData(sUserName)).Result
     End Function
 
     Private Shared Sub AssertSignedIn(objResponse As HttpResponseMessage)
@@ -100,6 +106,8 @@ Public Class LoginTests
     <Fact>
     Public Sub HandedOverSignOn()
         AssertSignedIn(HandOver("testdoctor"))
+        ' Credentials in a query string are not taken.
+        Assert.Equal(HttpStatusCode.OK, GetPage("?" & HandOverData("testdoctor").ReadAsStringAsync().Result).StatusCode)
         Dim sPage As String = HandOver("testclerk").Content.ReadAsStringAsync().Result
         Assert.Matches("id=""txtUsername""[^>]*value=""testclerk""|value=""testclerk""[^>]*id=""txtUsername""", sPage)
         Assert.Contains("You have no right to login as a doctor", sPage)
