@@ -103,28 +103,18 @@ Public Class doctorlogin_aspx
     <System.Diagnostics.DebuggerNonUserCode()>
     Private Function BuildHeadControl() As HtmlHead
         Dim head As New HtmlHead("head")
-        Dim title As HtmlTitle = BuildTitleControl()
-        Dim viewportMeta, descriptionMeta, authorMeta As HtmlMeta
-        Dim styleLink, formsStyleLink, iconLink, jqueryUiLink As HtmlLink
         Dim accessor As IParserAccessor = head
-        accessor.AddParsedSubObject(title)
+        accessor.AddParsedSubObject(BuildTitleControl())
         accessor.AddParsedSubObject(New LiteralControl(vbCrLf & "   <!-- "))
-        viewportMeta = BuildViewportMetaControl()
-        accessor.AddParsedSubObject(viewportMeta)
+        accessor.AddParsedSubObject(BuildViewportMetaControl())
         accessor.AddParsedSubObject(New LiteralControl("-->" & vbCrLf & "    "))
-        descriptionMeta = BuildDescriptionMetaControl()
-        accessor.AddParsedSubObject(descriptionMeta)
-        authorMeta = BuildAuthorMetaControl()
-        accessor.AddParsedSubObject(authorMeta)
-        styleLink = BuildStyleLinkControl()
-        accessor.AddParsedSubObject(styleLink)
-        formsStyleLink = BuildFormsStyleLinkControl()
-        accessor.AddParsedSubObject(formsStyleLink)
-        iconLink = BuildIconLinkControl()
-        accessor.AddParsedSubObject(iconLink)
+        accessor.AddParsedSubObject(BuildDescriptionMetaControl())
+        accessor.AddParsedSubObject(BuildAuthorMetaControl())
+        accessor.AddParsedSubObject(BuildStyleLinkControl())
+        accessor.AddParsedSubObject(BuildFormsStyleLinkControl())
+        accessor.AddParsedSubObject(BuildIconLinkControl())
         accessor.AddParsedSubObject(New LiteralControl(vbCrLf & " " & vbCrLf & "  <!--<script src=""assets/js/jquery.js""></script>-->" & vbCrLf & "  "))
-        jqueryUiLink = BuildJQueryUiLinkControl()
-        accessor.AddParsedSubObject(jqueryUiLink)
+        accessor.AddParsedSubObject(BuildJQueryUiLinkControl())
         accessor.AddParsedSubObject(Me.CreateResourceBasedLiteralControl(0, 911, True))
         Return head
     End Function
