@@ -228,15 +228,11 @@ Public Class doctorlogin_aspx
     <System.Diagnostics.DebuggerNonUserCode()>
     Private Sub BuildControlTree(ByVal page As doctorlogin_aspx)
         InitializeCulture()
-        Dim head As HtmlHead
-        Dim form As HtmlForm
         Dim accessor As IParserAccessor = page
         accessor.AddParsedSubObject(New LiteralControl(vbCrLf & vbCrLf & "<!DOCTYPE html PUBLIC ""-//W3C//DTD XHTML 1.0 Transitional//EN"" ""http://www.w3.org/TR/xhtml1/DTD/xhtml1-transitional.dtd"">" & vbCrLf & vbCrLf & "<html xmlns=""http://www.w3.org/1999/xhtml"">" & vbCrLf))
-        head = BuildHeadControl()
-        accessor.AddParsedSubObject(head)
+        accessor.AddParsedSubObject(BuildHeadControl())
         accessor.AddParsedSubObject(Me.CreateResourceBasedLiteralControl(911, 398, True))
-        form = BuildForm1()
-        accessor.AddParsedSubObject(form)
+        accessor.AddParsedSubObject(BuildForm1())
         accessor.AddParsedSubObject(New LiteralControl(vbCrLf & "</body>" & vbCrLf & "</html>" & vbCrLf))
     End Sub
 
